@@ -197,7 +197,7 @@ Partial Public Class Common_PatientMessages
             With dto
                 If (txtMsg.Value.Trim.Length > 0) Then
                     .PM_SLNO = 0
-                    .SUBJECT = txtMsg.Value.Trim.Replace("'", "''")
+                    .SUBJECT = txtMsg.Value.Trim
                     .PT_NO = Request("Pt_No").Trim
                     .MH_CODE = Session("HoCode").Trim
                     .PMC_PRIORITY = cmbPriority.SelectedValue
