@@ -15,8 +15,9 @@ Namespace Cylaza.Mediware.CAS.Core
             Dim conditions As New List(Of String)
             Dim parameters As New List(Of Object)
             For Each item In cri.Items
-                conditions.Add(item.Item1 & " " & item.Item2 & " @p" & parameters.Count \ 2)
-                parameters.Add("p" & parameters.Count \ 2)
+                Dim name As String = "p" & conditions.Count
+                conditions.Add(item.Item1 & " " & item.Item2 & " @" & name)
+                parameters.Add(name)
                 parameters.Add(item.Item3)
             Next
             Dim sql As String = PatientSql
