@@ -88,7 +88,8 @@ Public Class Browser
         form.AddRange({"ScriptManager1=updMsg%7CbtnSave", "__EVENTTARGET=btnSave", "__ASYNCPOST=true", "txtMsg=" & WebUtility.UrlEncode(text)})
         If Not fields.Any(Function(f) f.StartsWith("cmbPriority=")) Then form.Add("cmbPriority=L")
         For Each name In {"__VIEWSTATE", "__VIEWSTATEGENERATOR", "__EVENTVALIDATION", "hidMsgCount", "hdnMerged", "hdnBlk", "hdnBlkMsg"}
-            If Hidden(html, name) IsNot Nothing Then form.Add(name & "=" & WebUtility.UrlEncode(Hidden(html, name)))
+            Dim value = Hidden(html, name)
+            If value IsNot Nothing Then form.Add(name & "=" & WebUtility.UrlEncode(value))
         Next
         Return Read(PagePath & "?Pt_No=" & ptNo, String.Join("&", form), "application/x-www-form-urlencoded")
     End Function
