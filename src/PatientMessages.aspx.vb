@@ -75,7 +75,7 @@ Partial Public Class Common_PatientMessages
     Public Sub GetPatientBlockData()
         Dim objPatMsgBLL As New PatientMessageBLL
         Dim Dt As New DataTable
-        Dt = objPatMsgBLL.GetPatietBlockData(Request("Pt_No").Trim, "PTC_MHCODE = '" & Session("HoCode") & "'")
+        Dt = objPatMsgBLL.GetPatientBlockData(Request("Pt_No").Trim, "PTC_MHCODE = '" & Session("HoCode") & "'")
         If (Dt.Rows.Count > 0) Then
             If (Dt.Rows(0)("PTC_STOP") = "Y") Then
                 hdnBlk.Value = "B"
@@ -131,7 +131,7 @@ Partial Public Class Common_PatientMessages
                     If HttpContext.Current.Session("UserCode").ToString.Trim = row("US_CODE") Then
 
                         If dv(0)("PMN_SLNO") = row("PMN_SLNO") Then ' Only for Latest Msgs of logged User 
-                            DtLoc = objPatMsgBLLLoc.GetPatietBlockData(paramData("Pt_No").Trim, "PTC_MHCODE = '" + Replace(paramData("MhCode"), "'", "''") + "'")
+                            DtLoc = objPatMsgBLLLoc.GetPatientBlockData(paramData("Pt_No").Trim, "PTC_MHCODE = '" + Replace(paramData("MhCode"), "'", "''") + "'")
                             If DtLoc.Rows.Count = 0 AndAlso row("PMC_BLOCKREMOVED") = "N" Then
                                 Sb.AppendLine("<img class='MsgCancel' title='Cancel Message'  data-Slno='" & row("PMN_SLNO") & "' src='../img/whiteclose.png' />")
                             End If

@@ -30,7 +30,7 @@ Public Class PatientMessageBLLTests
     End Function
 
     Private Function Block(ByVal ho As String) As DataTable
-        Return bll.GetPatietBlockData("P0001", "PTC_MHCODE = '" & ho & "'")
+        Return bll.GetPatientBlockData("P0001", "PTC_MHCODE = '" & ho & "'")
     End Function
 
     <Fact>

@@ -7,7 +7,7 @@ Namespace Cylaza.Mediware.CAS.Core
     ''' </summary>
     Public Class PatientMessageBLL
         ''' <summary>The patient's block or alert row that also meets filter, SQL on patient_blocks.</summary>
-        Public Function GetPatietBlockData(ByVal ptNo As String, ByVal filter As String) As DataTable
+        Public Function GetPatientBlockData(ByVal ptNo As String, ByVal filter As String) As DataTable
             Return Fill("SELECT PTC_STOP, PTC_DESC, PTC_PTMERGE FROM patient_blocks WHERE PTC_PTNO = @ptno AND " & filter,
                         "ptno", ptNo)
         End Function
