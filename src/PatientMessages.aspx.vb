@@ -13,7 +13,6 @@ Partial Public Class Common_PatientMessages
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim objGen As New GenFunction
         Dim objPatBLL As New PatientBLL
-        Dim objPatMsgBLL As New PatientMessageBLL
         Dim Dt As New DataTable
         If Not IsPostBack Then
             objGen.CheckSession()
@@ -108,7 +107,6 @@ Partial Public Class Common_PatientMessages
         Dim Dt As New DataTable
         Dim Sb As New StringBuilder
         Dim objGen As New GenFunction
-        Dim Outobljob As New OutPatientBLL()
         Dim objPatMsgBLLLoc As New PatientMessageBLL
         Dim DtLoc As New DataTable
         Dim LastDate As String = ""
@@ -127,7 +125,6 @@ Partial Public Class Common_PatientMessages
                     Sb.AppendLine("" & HttpUtility.HtmlEncode(row("PMC_SUBJECT").ToString) & "")
                     Sb.AppendLine("</div>")
                     Sb.AppendLine("<div class='MsgRightInfo'>")
-                    Dim dvMsgSelect = Dt.Select("US_CODE='" & row("US_CODE") & "'", "PMN_SLNO DESC")
                     If HttpContext.Current.Session("UserCode").ToString.Trim = row("US_CODE") Then
 
                         If dv(0)("PMN_SLNO") = row("PMN_SLNO") Then ' Only for Latest Msgs of logged User 
