@@ -49,7 +49,7 @@ Namespace Cylaza.Mediware.CAS.Core
                         Execute(conn, "INSERT INTO patient_blocks (PTC_PTNO, PTC_MHCODE, PTC_STOP, PTC_DESC, PTC_PTMERGE)" &
                                 " VALUES (@ptno, @mh, @stop, @desc, 'N') ON CONFLICT (PTC_PTNO, PTC_MHCODE) DO UPDATE" &
                                 " SET PTC_STOP = EXCLUDED.PTC_STOP, PTC_DESC = EXCLUDED.PTC_DESC, PTC_PTMERGE = 'N'",
-                                "ptno", dto.PT_NO, "mh", dto.MH_CODE, "stop", If(dto.blockactivation = "Y", "Y", "N"),
+                                "ptno", dto.PT_NO, "mh", dto.MH_CODE, "stop", dto.blockactivation,
                                 "desc", dto.SUBJECT)
                     End If
                 Else
